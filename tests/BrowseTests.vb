@@ -1,0 +1,76 @@
+Imports System.IO
+Imports Xunit
+
+Public Class BrowseTests
+    Private Shared ReadOnly SJis As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift-JIS")
+
+    ''' <summary>
+    ''' A data folder as the start and the import leave it, with Form1 behind the licence check.
+    ''' </summary>
+    Private Shared Function DataFolder() As Form1
+        CDirectory = Path.Combine(Path.GetTempPath(), "cob_browse")
+        If Directory.Exists(CDirectory) Then Directory.Delete(CDirectory, True)
+        Directory.CreateDirectory(Path.Combine(CDirectory, "jdata", "css"))
+        Directory.CreateDirectory(Path.Combine(CDirectory, "jdata", "規則集"))
+        Directory.CreateDirectory(Path.Combine(CDirectory, "jdata", "例規集", "img"))
+        For Each name As String In {"本則", "別表", "tempjourei"}
+            File.WriteAllText(Path.Combine(CDirectory, "jdata", "例規集", name & ".html"), "<!-- ★10▲ -->" & vbCrLf & name, SJis)
+        Next
+        Dim f As Form1 = Global.COB.My.MyProject.Forms.Form1
+        f.ToolStripTextBox2.Text = "."
+        Return f
+    End Function
+
+    Private Shared Function Items(ByVal list As ListBox) As String()
+        Dim names As String() = list.Items.Cast(Of String)().ToArray()
+        Array.Sort(names)
+        Return names
+    End Function
+
+    <Fact>
+    Public Sub FolderListLeavesOutCssAndFiltersByRegularExpression()
+        Dim f As Form1 = DataFolder()
+        Assert.Equal({"例規集", "規則集"}, Items(f.ListBox1))
+        f.ToolStripTextBox2.Text = "^例"
+        Assert.Equal({"例規集"}, Items(f.ListBox1))
+    End Sub
+
+    <Fact>
+    Public Sub ChosenFolderListsItsOrdinancesWithoutTheWorkingCopy()
+        Dim f As Form1 = DataFolder()
+        f.ListBox1.SelectedItem = "例規集"
+        Assert.Equal({"別表", "本則"}, Items(f.ListBox2))
+        f.ToolStripTextBox3.Text = "本"
+        Assert.Equal({"本則"}, Items(f.ListBox2))
+        f.ToolStripTextBox3.Text = ""
+    End Sub
+
+    <Fact>
+    Public Sub ChosenOrdinanceOpensThroughTheWorkingCopy()
+        Dim f As Form1 = DataFolder()
+        f.ListBox1.SelectedItem = "例規集"
+        JType = 0
+        f.ListBox2.SelectedItem = "本則"
+        Dim folder As String = Path.Combine(CDirectory, "jdata", "例規集")
+        Assert.Equal(File.ReadAllText(Path.Combine(folder, "本則.html")), File.ReadAllText(Path.Combine(folder, "tempjourei.html")))
+        Assert.Equal(10, JType)
+        Assert.Equal("Color Ordinance Browser 条例調理師　【例規集 － 本則】", f.Text)
+    End Sub
+
+    <Fact>
+    Public Sub LawLinkButtonStartsIExploreWithTheLinkAddress()
+        Dim bin As String = Path.Combine(Path.GetTempPath(), "cob_bin")
+        Dim said As String = Path.Combine(bin, "said.txt")
+        Directory.CreateDirectory(bin)
+        File.Delete(said)
+        File.WriteAllText(Path.Combine(bin, "IExplore.exe"), "#!/bin/sh" & vbLf & "echo ""$*"" > " & said & vbLf)
+        Process.Start("chmod", "+x " & Path.Combine(bin, "IExplore.exe")).WaitForExit()
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & Environment.GetEnvironmentVariable("PATH"))
+        Global.COB.My.MyProject.Forms.Form1.ToolStripButton8.PerformClick()
+        For i As Integer = 1 To 50
+            If File.Exists(said) AndAlso File.ReadAllText(said) <> "" Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Assert.Equal("http://www.reiki-link.example/reikidb/reikilink.htm", File.ReadAllText(said).Trim())
+    End Sub
+End Class

@@ -1,0 +1,83 @@
+Imports System.IO
+Imports Xunit
+
+Public Class IndexTests
+    Private Shared ReadOnly SJis As System.Text.Encoding = System.Text.Encoding.GetEncoding("Shift-JIS")
+
+    Private Shared Function KSChange(ByVal text As String) As String
+        Dim f As Form1 = Global.COB.My.MyProject.Forms.Form1
+        f.KanSanOut = text
+        f.KSChange()
+        Return f.KanSanIn
+    End Function
+
+    <Fact>
+    Public Sub KSChangeTurnsArticleNumbersAndAmountsToDigits()
+        Assert.Equal("第12条の3", KSChange("第十二条の三"))
+        Assert.Equal("2,300円を納める", KSChange("二千三百円を納める"))
+        Assert.Equal("一時所得", KSChange("一時所得"))
+    End Sub
+
+    <Fact>
+    Public Sub Conv2numReadsPlacesAndDigitRuns()
+        Dim f As Form1 = Global.COB.My.MyProject.Forms.Form1
+        Assert.Equal("2345", f.conv2num("二千三百四十五", 7, 0))
+        Assert.Equal("2,345", f.conv2num("二千三百四十五", 7, 1))
+        Assert.Equal("205", f.conv2num("二百五", 3, 0))
+        Assert.Equal("15", f.conv2num("十五", 2, 0))
+        Assert.Equal("120", f.conv2num("一二〇", 3, 0))
+    End Sub
+
+    <Fact>
+    Public Sub SujiReplacesKanjiNumerals()
+        Dim f As Form1 = Global.COB.My.MyProject.Forms.Form1
+        Assert.Equal("23", f.Suji("二十三"))
+        Assert.Equal("305", f.Suji("三百五"))
+        Assert.Equal("1023", f.Suji("千二十三"))
+        Assert.Equal(0, f.Suji(""))
+    End Sub
+
+    ''' <summary>
+    ''' Builds the index from a saved file, as ToolStripButton6 does once the working copy is shown.
+    ''' </summary>
+    Private Shared Function MakeNode(ByVal type As Byte, ByVal saved As String) As TreeNode
+        Dim f As Form1 = Global.COB.My.MyProject.Forms.Form1
+        Dim file As String = Path.Combine(Path.GetTempPath(), "cob_index.html")
+        System.IO.File.WriteAllText(file, "<!-- ★" & type & "▲ -->" & vbCrLf & saved, SJis)
+        JType = type
+        f.FolderName = "例規"
+        f.SelJourei = "本則"
+        f.ViewData2 = file
+        GetType(Form1).GetMethod("MakeNode", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing)
+        Assert.Equal(1, f.TreeView1.Nodes.Count)
+        Assert.Equal("例規 本則", f.TreeView1.Nodes(0).Text)
+        Return f.TreeView1.Nodes(0)
+    End Function
+
+    <Fact>
+    Public Sub MakeNodeIndexesType10Articles()
+        Dim root As TreeNode = MakeNode(10,
+            "<DIV class=""arttitle"">（目的）</div>" & vbCrLf &
+            "<DIV class=JYOU><A name=""JUMP_JYO_12 3 0""></A><B>第十二条の三</B>　この条例は、<span class=""t1"">（甲）</span></div>" & vbCrLf &
+            "本文のみの行 JYOU>" & vbCrLf &
+            "<DIV class=JYOU><A name=""JUMP_JYO_5 0 0""></A><B>第五条</B>　定める。</div>")
+        Assert.Equal(2, root.Nodes.Count)
+        Assert.Equal("第12条の3 （目的）", root.Nodes(0).Text)
+        Assert.Equal("#JUMP_JYO_12 3 0", root.Nodes(0).Tag)
+        Assert.Equal("第5条 ", root.Nodes(1).Text)
+        Assert.Equal("#JUMP_JYO_5 0 0", root.Nodes(1).Tag)
+    End Sub
+
+    <Fact>
+    Public Sub MakeNodeIndexesType20ArticlesAndSupplementaryProvisions()
+        Dim root As TreeNode = MakeNode(20,
+            "<DIV class=""arttitle"">（目的）</div>" & vbCrLf &
+            "<DIV class=jou>第三条の二　この規則は、<span class=""u1"">「甲」</span>による。</div>" & vbCrLf &
+            "<DIV class=fusoku-jou>第一条　公布の日から施行する。</div>")
+        Assert.Equal(2, root.Nodes.Count)
+        Assert.Equal("第3条の2 （目的）", root.Nodes(0).Text)
+        Assert.Equal("#j3-2", root.Nodes(0).Tag)
+        Assert.Equal("附則 第一条 ", root.Nodes(1).Text)
+        Assert.Equal("", root.Nodes(1).Tag)
+    End Sub
+End Class
