@@ -609,15 +609,15 @@ Public Class Form1
         ' Hundreds follow the same pattern: "三百四五" gives "345", "三百五" gives "305" and "三百" gives
         ' "300". Two trailing digits are checked before one, because a one-digit pattern also
         ' matches longer runs.
-        If System.Text.RegularExpressions.Regex.IsMatch(SData, "[^2-9]百$") Then
+        If System.Text.RegularExpressions.Regex.IsMatch(SData, "(^|[^2-9])百$") Then
             SData = System.Text.RegularExpressions.Regex.Replace(SData, "百", "100")
         End If
 
-        If System.Text.RegularExpressions.Regex.IsMatch(SData, "[^2-9]百[0-9]{2}") Then
+        If System.Text.RegularExpressions.Regex.IsMatch(SData, "(^|[^2-9])百[0-9]{2}") Then
             SData = System.Text.RegularExpressions.Regex.Replace(SData, "百", "1")
         End If
 
-        If System.Text.RegularExpressions.Regex.IsMatch(SData, "[^2-9]百[0-9]{1}") Then
+        If System.Text.RegularExpressions.Regex.IsMatch(SData, "(^|[^2-9])百[0-9]{1}") Then
             SData = System.Text.RegularExpressions.Regex.Replace(SData, "百", "10")
         End If
 

@@ -33,6 +33,7 @@ Public Class IndexTests
         Dim f As Form1 = Global.COB.My.MyProject.Forms.Form1
         Assert.Equal("23", f.Suji("二十三"))
         Assert.Equal("305", f.Suji("三百五"))
+        Assert.Equal("120", f.Suji("百二十"))
         Assert.Equal("1023", f.Suji("千二十三"))
         Assert.Equal(0, f.Suji(""))
     End Sub
