@@ -7,7 +7,7 @@ Public Class BrowseTests
     ''' <summary>
     ''' A data folder as the start and the import leave it, with Form1 behind the licence check.
     ''' </summary>
-    Private Shared Function DataFolder() As Form1
+    Friend Shared Function DataFolder() As Form1
         CDirectory = Path.Combine(Path.GetTempPath(), "cob_browse")
         If Directory.Exists(CDirectory) Then Directory.Delete(CDirectory, True)
         Directory.CreateDirectory(Path.Combine(CDirectory, "jdata", "css"))
@@ -18,6 +18,7 @@ Public Class BrowseTests
         Next
         Dim f As Form1 = Global.COB.My.MyProject.Forms.Form1
         f.ToolStripTextBox2.Text = "."
+        f.ListBox1.SelectedIndex = -1
         Return f
     End Function
 
@@ -55,6 +56,42 @@ Public Class BrowseTests
         Assert.Equal(File.ReadAllText(Path.Combine(folder, "本則.html")), File.ReadAllText(Path.Combine(folder, "tempjourei.html")))
         Assert.Equal(10, JType)
         Assert.Equal("Color Ordinance Browser 条例調理師　【例規集 － 本則】", f.Text)
+    End Sub
+
+    <Fact>
+    Public Sub TopButtonShowsTheStartPage()
+        Dim f As Form1 = DataFolder()
+        File.WriteAllText(Path.Combine(CDirectory, "cob.html"), "<html><head><meta charset=""utf-8""><title>条例調理師</title></head><body></body></html>")
+        f.ToolStripButton4.PerformClick()
+        Assert.Equal(Path.Combine(CDirectory, "cob.html"), f.WebBrowser1.Url.LocalPath)
+        Assert.Equal("条例調理師", f.WebBrowser1.Document.Title)
+    End Sub
+
+    <Fact>
+    Public Sub AddressBoxShowsOnlyWebAddresses()
+        Dim f As Form1 = DataFolder()
+        Dim free As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        free.Start()
+        Dim address As String = "http://127.0.0.1:" & CType(free.LocalEndpoint, Net.IPEndPoint).Port & "/jourei.html"
+        free.Stop()
+        Dim server As New Net.HttpListener
+        server.Prefixes.Add(address.Replace("jourei.html", ""))
+        server.Start()
+        server.BeginGetContext(Sub(result)
+                                   Dim context As Net.HttpListenerContext = server.EndGetContext(result)
+                                   Dim page As Byte() = SJis.GetBytes("<html><head><meta charset=""Shift_JIS""><title>十条例</title></head><body>本文</body></html>")
+                                   context.Response.OutputStream.Write(page, 0, page.Length)
+                                   context.Response.Close()
+                               End Sub, Nothing)
+        f.ToolStripTextBox1.Text = address
+        f.ToolStripButton2.PerformClick()
+        server.Stop()
+        Assert.Equal(address, f.WebBrowser1.Url.ToString())
+        Assert.Equal("十条例", f.WebBrowser1.Document.Title)
+        Assert.Equal("本文", f.WebBrowser1.Document.Body.InnerHtml)
+        f.ToolStripTextBox1.Text = Path.Combine(CDirectory, "cob.html")
+        f.ToolStripButton2.PerformClick()
+        Assert.Equal(address, f.WebBrowser1.Url.ToString())
     End Sub
 
     <Fact>

@@ -81,4 +81,39 @@ Public Class IndexTests
         Assert.Equal("附則 第一条 ", root.Nodes(1).Text)
         Assert.Equal("", root.Nodes(1).Tag)
     End Sub
+
+    ''' <summary>
+    ''' Opens a saved ordinance from the list, as a user chooses it, and shows its index.
+    ''' </summary>
+    Private Shared Function OpenIndex(ByVal type As Byte, ByVal saved As String) As Form1
+        Dim f As Form1 = BrowseTests.DataFolder()
+        File.WriteAllText(Path.Combine(CDirectory, "jdata", "例規集", "目次.html"), "<!-- ★" & type & "▲ -->" & vbCrLf & saved, SJis)
+        f.ListBox1.SelectedItem = "例規集"
+        f.ListBox2.SelectedItem = "目次"
+        Assert.Equal(Path.Combine(CDirectory, "jdata", "例規集", "tempjourei.html"), f.WebBrowser1.Url.LocalPath)
+        f.ToolStripButton6.PerformClick()
+        Assert.False(f.SplitContainer3.Panel1Collapsed)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub IndexButtonShowsType10ArticlesAndJumpsToTheChosenOne()
+        Dim f As Form1 = OpenIndex(10, "<DIV class=JYOU><A name=""JUMP_JYO_5 0 0""></A><B>第五条</B>　定める。</div>")
+        Dim article As TreeNode = f.TreeView1.Nodes(0).Nodes(0)
+        Assert.Equal("第5条 ", article.Text)
+        ' Mono raises AfterSelect only once the tree has its window, as it has on screen.
+        Assert.NotEqual(IntPtr.Zero, f.TreeView1.Handle)
+        f.TreeView1.SelectedNode = article
+        Assert.Equal("tempjourei.html", Path.GetFileName(f.WebBrowser1.Url.LocalPath))
+        Assert.Equal("#JUMP_JYO_5 0 0", Uri.UnescapeDataString(f.WebBrowser1.Url.Fragment))
+        f.ToolStripButton6.PerformClick()
+        Assert.True(f.SplitContainer3.Panel1Collapsed)
+    End Sub
+
+    <Fact>
+    Public Sub Type20OrdinanceOpensWithoutWaitingForeverAndShowsItsIndex()
+        Dim f As Form1 = OpenIndex(20, "<DIV class=jou>第三条の二　この規則は、定める。</div>")
+        Assert.Equal(WebBrowserReadyState.Complete, f.WebBrowser1.ReadyState)
+        Assert.Equal("#j3-2", f.TreeView1.Nodes(0).Nodes(0).Tag)
+    End Sub
 End Class
