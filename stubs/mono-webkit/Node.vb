@@ -56,7 +56,8 @@ Namespace Mono.WebKit
         End Function
 
         ''' <summary>
-        ''' The element's content as the page holds it.
+        ''' The element's content, re-written by HtmlAgilityPack: tag names in lower case, and
+        ''' attribute values of only letters, digits, -, _ and . without quotes (WebBrowser.vb's Go).
         ''' </summary>
         Public Property InnerHTML As String Implements IElement.InnerHTML
             Get

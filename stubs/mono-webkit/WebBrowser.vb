@@ -117,6 +117,13 @@ Namespace Mono.WebKit
             End Try
             Dim doc As New HtmlAgilityPack.HtmlDocument
             doc.LoadHtml(html)
+            ' Values of only letters, digits, -, _ and . are written bare, as Internet Explorer's
+            ' innerHTML writes them (class=jou>), which the program's patterns read.
+            For Each element As HtmlAgilityPack.HtmlNode In doc.DocumentNode.Descendants()
+                For Each attribute As HtmlAgilityPack.HtmlAttribute In element.Attributes
+                    If Regex.IsMatch(attribute.Value, "^[A-Za-z0-9_.-]+$") Then attribute.QuoteType = HtmlAgilityPack.AttributeValueQuote.None
+                Next
+            Next
             page = New Node(doc.DocumentNode, address.AbsoluteUri)
             DirectCast(handlers("LoadStarted"), LoadStartedEventHandler)?.Invoke(Me, New LoadStartedEventArgs(page.Url, ""))
             DirectCast(handlers("LoadCommited"), LoadCommitedEventHandler)?.Invoke(Me, New LoadCommitedEventArgs(page.Url))
