@@ -217,9 +217,9 @@ Module DataConvert
                 a2tag = ""
                 a2tag = R2.Substring(a, 1)
                 If a2tag = "（" Then
-                    ' Clacket1 is raised by every （ met while a 「 is open and is not lowered by ）.
-                    ' At the next 」 that many extra </span> are written and it returns to 0;
-                    ' brackets1 is left unchanged by that step.
+                    ' Clacket1 counts the （ opened while a 「 is open and not yet closed by ）. At
+                    ' the next 」 they are closed with it, and brackets1 drops by as many. A ） with
+                    ' no （ open on the line is written plain.
                     If UClacket1 > 0 Then
                         Clacket1 = Clacket1 + 1
                     End If
@@ -234,9 +234,10 @@ Module DataConvert
                         Case Is > 2
                             R3 = R3 + "<span class=""t3"">" + a2tag
                     End Select
-                ElseIf a2tag = "）" Then
+                ElseIf a2tag = "）" And brackets1 > 0 Then
                     R3 = R3 + a2tag + "</span>"
                     brackets1 = brackets1 - 1
+                    If Clacket1 > 0 Then Clacket1 = Clacket1 - 1
                 ElseIf a2tag = "「" Then
                     R3 = R3 + "<span class=""u1"">" + a2tag 'u1のクラス名を付ける(カギ括弧)
                     UClacket1 = UClacket1 + 1
@@ -247,6 +248,7 @@ Module DataConvert
                         For ick = 1 To Clacket1
                             R3 = R3 + "</span>"
                         Next
+                        brackets1 = brackets1 - Clacket1
                         Clacket1 = 0
                     End If
 
@@ -364,9 +366,9 @@ Module DataConvert
             Tx2 = System.Text.RegularExpressions.Regex.Replace(Tx2, "</td>", "</td>" + vbCrLf, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             Tx2 = System.Text.RegularExpressions.Regex.Replace(Tx2, "</table>", "</table>" + vbCrLf, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             ' The title marker appears as sagari31 or sagari30, with or without a space after =
-            ' and with or without quotes; each written form gets its own pattern, all matched
-            ' case-insensitively.
-            Tx2 = System.Text.RegularExpressions.Regex.Replace(Tx2, "= ""sagari31""", "=""arttitle""", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            ' and with or without quotes; the quoted forms share the first pattern, each bare form
+            ' has its own, all matched case-insensitively.
+            Tx2 = System.Text.RegularExpressions.Regex.Replace(Tx2, "= ?""sagari3[01]""", "=""arttitle""", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             Tx2 = System.Text.RegularExpressions.Regex.Replace(Tx2, "=sagari31", "=""arttitle""", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             Tx2 = System.Text.RegularExpressions.Regex.Replace(Tx2, "= sagari31", "=""arttitle""", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             Tx2 = System.Text.RegularExpressions.Regex.Replace(Tx2, "=sagari30", "=""arttitle""", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
@@ -495,9 +497,10 @@ Module DataConvert
                         Case Is > 2
                             R3 = R3 + "<span class=""t3"">" + a2tag
                     End Select
-                ElseIf a2tag = "）" Then
+                ElseIf a2tag = "）" And brackets1 > 0 Then
                     R3 = R3 + a2tag + "</span>"
                     brackets1 = brackets1 - 1
+                    If Clacket1 > 0 Then Clacket1 = Clacket1 - 1
                 ElseIf a2tag = "「" Then
                     R3 = R3 + "<span class=""u1"">" + a2tag 'u1のクラス名を付ける(カギ括弧)
                     UClacket1 = UClacket1 + 1
@@ -508,6 +511,7 @@ Module DataConvert
                         For ick = 1 To Clacket1
                             R3 = R3 + "</span>"
                         Next
+                        brackets1 = brackets1 - Clacket1
                         Clacket1 = 0
                     End If
 
@@ -590,7 +594,7 @@ Module DataConvert
             Tx2 = ""
             Tx1 = sr.ReadLine()
             If K = 1 Then
-                MsgBox(Tx1)
+                sw1.WriteLine(Tx1)
             ElseIf K = 4 Then
                 Tx2 = linkline + vbCrLf + Tx1
                 sw1.WriteLine(Tx2)
@@ -682,9 +686,10 @@ Module DataConvert
                         Case Is > 2
                             R3 = R3 + "<span class=""t3"">" + a2tag
                     End Select
-                ElseIf a2tag = "）" Then
+                ElseIf a2tag = "）" And brackets1 > 0 Then
                     R3 = R3 + a2tag + "</span>"
                     brackets1 = brackets1 - 1
+                    If Clacket1 > 0 Then Clacket1 = Clacket1 - 1
                 ElseIf a2tag = "「" Then
                     R3 = R3 + "<span class=""u1"">" + a2tag 'u1のクラス名を付ける(カギ括弧)
                     UClacket1 = UClacket1 + 1
@@ -695,6 +700,7 @@ Module DataConvert
                         For ick = 1 To Clacket1
                             R3 = R3 + "</span>"
                         Next
+                        brackets1 = brackets1 - Clacket1
                         Clacket1 = 0
                     End If
 
@@ -781,12 +787,10 @@ Module DataConvert
             R1 = System.Text.RegularExpressions.Regex.Replace(R1, "/P", "/p", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             R1 = System.Text.RegularExpressions.Regex.Replace(R1, "<TH", "<th", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             R1 = System.Text.RegularExpressions.Regex.Replace(R1, "/TH", "/th", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            R1 = System.Text.RegularExpressions.Regex.Replace(R1, "TR", "tr", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            R1 = System.Text.RegularExpressions.Regex.Replace(R1, "TD", "td", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            R1 = System.Text.RegularExpressions.Regex.Replace(R1, "DIV", "div", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
-            ' This puts a space before <p>. A line that began with a <p tag therefore starts with
-            ' a space, and the ^[^<] test further down sends it to the log, not to xml_j.txt.
-            R1 = System.Text.RegularExpressions.Regex.Replace(R1, "<p.*?>", " <p>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            R1 = System.Text.RegularExpressions.Regex.Replace(R1, "<(/?)TR", "<$1tr", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            R1 = System.Text.RegularExpressions.Regex.Replace(R1, "<(/?)TD", "<$1td", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            R1 = System.Text.RegularExpressions.Regex.Replace(R1, "<(/?)DIV", "<$1div", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            R1 = System.Text.RegularExpressions.Regex.Replace(R1, "<p.*?>", "<p>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
             R1 = System.Text.RegularExpressions.Regex.Replace(R1, "<td.*?>", "<列>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             R1 = System.Text.RegularExpressions.Regex.Replace(R1, "<table.*?>", "<表>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
@@ -902,7 +906,9 @@ Module DataConvert
         R3 = Nothing
         Wj1 = ""
         Wj2 = ""
-        Wj3 = 1
+        ' Wj3 counts the lines written to the .xm file, the three header lines first, so WkWv is
+        ' the number of the last line that still holds </div>, which the copy below leaves out.
+        Wj3 = 3
         Flg1 = 0
         Flg2 = 0
         t1 = 0
@@ -955,7 +961,7 @@ Module DataConvert
             End If
 
             sw5.WriteLine(R1)
-            Wj3 = Wj3 + 1
+            Wj3 = Wj3 + UBound(Split(R1, vbLf)) + 1
             If System.Text.RegularExpressions.Regex.IsMatch(R1, "</div>", RegexOptions.IgnoreCase) = True Then
                 WkWv = Wj3
             End If
@@ -978,6 +984,7 @@ Module DataConvert
         Wj3 = 0
         While sr7.EndOfStream = False
             Wt = sr7.ReadLine()
+            Wj3 = Wj3 + 1
             If Wj3 = WkWv Then
             Else
                 sw7.WriteLine(Wt)

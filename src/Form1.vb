@@ -122,14 +122,15 @@ Public Class Form1
     End Sub
     ''' <summary>
     ''' Takes the type from the first line of temp.txt that holds a marker: JYOUMIDASHI gives 10 and
-    ''' sagari gives 20. The loop ends only on a marker line.
+    ''' sagari gives 20. The loop ends on a marker line or at the end of the file, which leaves
+    ''' JType as it was.
     ''' </summary>
     Private Sub JTypeCHK()
         Dim tURL As String = WebBrowser1.Url.ToString
         Dim stf As Byte = 0
         Dim sr As New System.IO.StreamReader(TempFolder & "\temp.txt", System.Text.Encoding.GetEncoding("Shift-JIS"))
 
-        Do While stf = 0
+        Do While stf = 0 And sr.EndOfStream = False
             Dim line As String = sr.ReadLine() '１行ずつ読み込み、Lineへ
             If System.Text.RegularExpressions.Regex.IsMatch(line, "JYOUMIDASHI", System.Text.RegularExpressions.RegexOptions.IgnoreCase) Then
                 JType = 10
@@ -150,7 +151,10 @@ Public Class Form1
 
         wc = New System.Net.WebClient
         html = WebBrowser1.Document.Body.InnerHtml
-        LocalName = WebBrowser1.DocumentTitle
+        ' The title names the ordinance's folder, so characters a file name can't hold become _.
+        LocalName = String.Join("_", WebBrowser1.DocumentTitle.Split(System.IO.Path.GetInvalidFileNameChars()))
+        ' The page is shown again from its own address, where GetHtmlData1/2 look for its images.
+        saveStr = WebBrowser1.Document.Url.ToString
         ' The body is saved in Shift-JIS because JTypeCHK reads it back with the same encoding.
         Dim sw As New System.IO.StreamWriter(TempFolder & "\temp.txt", False, System.Text.Encoding.GetEncoding("Shift-JIS"))
         sw.Write(html)
@@ -247,7 +251,7 @@ Public Class Form1
 
         wc = New System.Net.WebClient
         html = WebBrowser1.Document.Body.InnerHtml
-        LocalName = WebBrowser1.DocumentTitle
+        LocalName = String.Join("_", WebBrowser1.DocumentTitle.Split(System.IO.Path.GetInvalidFileNameChars()))
         saveStr = WebBrowser1.Document.Url.ToString
         gURL = Replace(saveStr, ".html", "_j.html")
         mURL = Replace(saveStr, ".html", "_m.html")
@@ -288,13 +292,13 @@ Public Class Form1
 
     End Sub
     ''' <summary>
-    ''' Resolves .. segments before comparing. The trailing backslash keeps a sibling such as jdata2
+    ''' Resolves .. segments before comparing. The trailing folder mark keeps a sibling such as jdata2
     ''' from counting as inside jdata. Path characters that Windows does not allow make GetFullPath
     ''' throw.
     ''' </summary>
     Private Function IsInsideFolder(ByVal target As String, ByVal baseFolder As String) As Boolean
         Dim full As String = System.IO.Path.GetFullPath(target)
-        Dim root As String = System.IO.Path.GetFullPath(baseFolder).TrimEnd("\"c) & "\"
+        Dim root As String = System.IO.Path.GetFullPath(baseFolder).TrimEnd(System.IO.Path.DirectorySeparatorChar) & System.IO.Path.DirectorySeparatorChar
         Return full.StartsWith(root, StringComparison.OrdinalIgnoreCase)
     End Function
     '*****************************
@@ -314,10 +318,13 @@ Public Class Form1
             Else
 
                 ' The folder filter is also a regular expression, and empty text matches every
-                ' folder.
-                If (System.Text.RegularExpressions.Regex.IsMatch(cDIR.Name, kiawy)) Then
-                    ListBox1.Items.Add(cDIR.Name)
-                End If
+                ' folder. A pattern that is not yet complete matches none.
+                Try
+                    If (System.Text.RegularExpressions.Regex.IsMatch(cDIR.Name, kiawy)) Then
+                        ListBox1.Items.Add(cDIR.Name)
+                    End If
+                Catch ex As ArgumentException
+                End Try
 
             End If
         Next cDIR
@@ -570,8 +577,10 @@ Public Class Form1
 
     Private Sub ToolStripTextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles ToolStripTextBox1.KeyPress
 
-        ' Runs on every key press, not only Enter.
-        Me.ToolStripButton2.PerformClick()
+        ' Enter shows the typed address; other keys go on typing it.
+        If e.KeyChar = ChrW(Keys.Enter) Then
+            Me.ToolStripButton2.PerformClick()
+        End If
 
     End Sub
     ''' <summary>
@@ -713,12 +722,15 @@ Public Class Form1
             fname = System.IO.Path.GetFileName(FolderName).ToString
 
             ' The filter text is a regular expression, not plain text, and an empty box lists
-            ' every file.
-            If (System.Text.RegularExpressions.Regex.IsMatch(System.IO.Path.GetFileNameWithoutExtension(targetDirectory), "jourei", System.Text.RegularExpressions.RegexOptions.IgnoreCase)) Then
+            ' every file. A pattern that is not yet complete lists none.
+            Try
+                If (System.Text.RegularExpressions.Regex.IsMatch(System.IO.Path.GetFileNameWithoutExtension(targetDirectory), "jourei", System.Text.RegularExpressions.RegexOptions.IgnoreCase)) Then
 
-            ElseIf (System.Text.RegularExpressions.Regex.IsMatch(System.IO.Path.GetFileNameWithoutExtension(targetDirectory), ToolStripTextBox3.Text)) Then
-                ListBox2.Items.Add(System.IO.Path.GetFileNameWithoutExtension(targetDirectory))
-            End If
+                ElseIf (System.Text.RegularExpressions.Regex.IsMatch(System.IO.Path.GetFileNameWithoutExtension(targetDirectory), ToolStripTextBox3.Text)) Then
+                    ListBox2.Items.Add(System.IO.Path.GetFileNameWithoutExtension(targetDirectory))
+                End If
+            Catch ex As ArgumentException
+            End Try
 
         Next fileEntry
     End Sub

@@ -34,6 +34,9 @@ Public Class BrowseTests
         Assert.Equal({"例規集", "規則集"}, Items(f.ListBox1))
         f.ToolStripTextBox2.Text = "^例"
         Assert.Equal({"例規集"}, Items(f.ListBox1))
+        ' A pattern still being typed matches no folder.
+        f.ToolStripTextBox2.Text = "("
+        Assert.Empty(Items(f.ListBox1))
     End Sub
 
     <Fact>
@@ -43,6 +46,8 @@ Public Class BrowseTests
         Assert.Equal({"別表", "本則"}, Items(f.ListBox2))
         f.ToolStripTextBox3.Text = "本"
         Assert.Equal({"本則"}, Items(f.ListBox2))
+        f.ToolStripTextBox3.Text = "["
+        Assert.Empty(Items(f.ListBox2))
         f.ToolStripTextBox3.Text = ""
     End Sub
 
@@ -84,7 +89,11 @@ Public Class BrowseTests
                                    context.Response.Close()
                                End Sub, Nothing)
         f.ToolStripTextBox1.Text = address
-        f.ToolStripButton2.PerformClick()
+        ' Typing goes on until Enter is pressed, which shows the address as 「表示」 does.
+        For Each key As Char In {"l"c, ChrW(Keys.Enter)}
+            Assert.NotEqual(address, f.WebBrowser1.Url?.ToString())
+            GetType(Control).GetMethod("OnKeyPress", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f.ToolStripTextBox1.TextBox, {New KeyPressEventArgs(key)})
+        Next
         server.Stop()
         Assert.Equal(address, f.WebBrowser1.Url.ToString())
         Assert.Equal("十条例", f.WebBrowser1.Document.Title)

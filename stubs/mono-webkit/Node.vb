@@ -68,10 +68,14 @@ Namespace Mono.WebKit
         End Property
 
         ''' <summary>
-        ''' The attribute as the page holds it, or "" when the element has none.
+        ''' The attribute as the page holds it, or "" when the element has none. A src is given as
+        ''' an absolute address, resolved against the page's, as Internet Explorer gives it.
         ''' </summary>
         Public Function GetAttribute(ByVal name As String) As String Implements IElement.GetAttribute
-            Return html.GetAttributeValue(name, "")
+            Dim value As String = html.GetAttributeValue(name, "")
+            Dim resolved As Uri = Nothing
+            If name.ToLower() = "src" AndAlso value <> "" AndAlso Uri.TryCreate(New Uri(address), value, resolved) Then Return resolved.AbsoluteUri
+            Return value
         End Function
 
         Public Overrides Function GetHashCode() As Integer Implements INode.GetHashCode, IDocument.GetHashCode, IElement.GetHashCode
