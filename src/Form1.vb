@@ -126,7 +126,6 @@ Public Class Form1
     ''' JType as it was.
     ''' </summary>
     Private Sub JTypeCHK()
-        Dim tURL As String = WebBrowser1.Url.ToString
         Dim stf As Byte = 0
         Dim sr As New System.IO.StreamReader(TempFolder & "\temp.txt", System.Text.Encoding.GetEncoding("Shift-JIS"))
 
@@ -145,11 +144,8 @@ Public Class Form1
     End Sub
     Private Sub GetBaseData()
         Dim html As String '条例をコードでベースとなるデータ
-        Dim wc As System.Net.WebClient
         Dim saveStr As String = ""
-        Dim stf As Byte = 0
 
-        wc = New System.Net.WebClient
         html = WebBrowser1.Document.Body.InnerHtml
         ' The title names the ordinance's folder, so characters a file name can't hold become _.
         LocalName = String.Join("_", WebBrowser1.DocumentTitle.Split(System.IO.Path.GetInvalidFileNameChars()))
@@ -163,7 +159,6 @@ Public Class Form1
 
     End Sub
     Private Sub GetHtmlData1() '供覧用データ取り込み終了
-        Dim wc As New System.Net.WebClient
         ' GetBaseData has just navigated, so this waits for the page to finish loading before
         ' reading its images.
         Do Until WebBrowser1.ReadyState = WebBrowserReadyState.Complete
@@ -206,11 +201,6 @@ Public Class Form1
     End Sub
     Private Sub GetHtmlData2() '供覧用データ取り込み終了
 
-        Dim saveStr As String = ""
-        Dim gURL As String = ""
-        Dim stf As Byte = 0
-        Dim wc As System.Net.WebClient
-        wc = New System.Net.WebClient
         For Each html As HtmlElement In Me.WebBrowser1.Document.GetElementsByTagName("img")
             Dim ss As String
 
@@ -242,15 +232,12 @@ Public Class Form1
         Next
     End Sub
     Private Sub GetHtmlData3() '供覧用データ取り込み終了
-        Dim html As String '条例をコードでベースとなるデータ
         Dim wc As System.Net.WebClient
         Dim saveStr As String = ""
         Dim gURL As String = ""
         Dim mURL As String = ""
-        Dim stf As Byte = 0
 
         wc = New System.Net.WebClient
-        html = WebBrowser1.Document.Body.InnerHtml
         LocalName = String.Join("_", WebBrowser1.DocumentTitle.Split(System.IO.Path.GetInvalidFileNameChars()))
         saveStr = WebBrowser1.Document.Url.ToString
         gURL = Replace(saveStr, ".html", "_j.html")
@@ -305,7 +292,6 @@ Public Class Form1
     'フォルダ選択ボックス制御 
     '******************************
     Private Sub GetFolder()
-        Dim misu As Integer = 0
         Dim kiawy As String = Me.ToolStripTextBox2.Text
         ListBox1.Items.Clear()
         Dim di = New System.IO.DirectoryInfo(CDirectory & "\jdata")
@@ -336,23 +322,19 @@ Public Class Form1
     End Sub
 
     Private Sub ListBox1_SelectedIndexChanged_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ListBox1.SelectedIndexChanged
-        Dim stf, fname As String
         Dim targetDirectory As String
 
         Try
             ListBox2.Items.Clear()
             FolderName = ListBox1.SelectedItem.ToString
             targetDirectory = CDirectory & "\jdata" & "\" & FolderName
-            stf = ""
             For Each fileEntry As String In System.IO.Directory.GetFiles(targetDirectory, "*.html", System.IO.SearchOption.AllDirectories)
-                targetDirectory = fileEntry
-                fname = System.IO.Path.GetFileName(FolderName).ToString
 
                 ' Names containing jourei are hidden, which keeps the tempjourei.html working copy
                 ' out of the list.
-                If (System.Text.RegularExpressions.Regex.IsMatch(System.IO.Path.GetFileNameWithoutExtension(targetDirectory), "jourei", System.Text.RegularExpressions.RegexOptions.IgnoreCase)) Then
+                If (System.Text.RegularExpressions.Regex.IsMatch(System.IO.Path.GetFileNameWithoutExtension(fileEntry), "jourei", System.Text.RegularExpressions.RegexOptions.IgnoreCase)) Then
                 Else
-                    ListBox2.Items.Add(System.IO.Path.GetFileNameWithoutExtension(targetDirectory))
+                    ListBox2.Items.Add(System.IO.Path.GetFileNameWithoutExtension(fileEntry))
                 End If
 
             Next fileEntry
@@ -708,26 +690,21 @@ Public Class Form1
 
 
     Private Sub ToolStripTextBox3_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripTextBox3.TextChanged
-        Dim stf, fname As String
-
         Dim targetDirectory As String
 
         ListBox2.Items.Clear()
         If ListBox1.SelectedItem Is Nothing Then Exit Sub
         FolderName = ListBox1.SelectedItem.ToString
         targetDirectory = CDirectory & "\jdata" & "\" & FolderName
-        stf = ""
         For Each fileEntry As String In System.IO.Directory.GetFiles(targetDirectory, "*.html", System.IO.SearchOption.AllDirectories)
-            targetDirectory = fileEntry
-            fname = System.IO.Path.GetFileName(FolderName).ToString
 
             ' The filter text is a regular expression, not plain text, and an empty box lists
             ' every file. A pattern that is not yet complete lists none.
             Try
-                If (System.Text.RegularExpressions.Regex.IsMatch(System.IO.Path.GetFileNameWithoutExtension(targetDirectory), "jourei", System.Text.RegularExpressions.RegexOptions.IgnoreCase)) Then
+                If (System.Text.RegularExpressions.Regex.IsMatch(System.IO.Path.GetFileNameWithoutExtension(fileEntry), "jourei", System.Text.RegularExpressions.RegexOptions.IgnoreCase)) Then
 
-                ElseIf (System.Text.RegularExpressions.Regex.IsMatch(System.IO.Path.GetFileNameWithoutExtension(targetDirectory), ToolStripTextBox3.Text)) Then
-                    ListBox2.Items.Add(System.IO.Path.GetFileNameWithoutExtension(targetDirectory))
+                ElseIf (System.Text.RegularExpressions.Regex.IsMatch(System.IO.Path.GetFileNameWithoutExtension(fileEntry), ToolStripTextBox3.Text)) Then
+                    ListBox2.Items.Add(System.IO.Path.GetFileNameWithoutExtension(fileEntry))
                 End If
             Catch ex As ArgumentException
             End Try
