@@ -164,14 +164,14 @@ Public Class Form1
         Do Until WebBrowser1.ReadyState = WebBrowserReadyState.Complete
             System.Windows.Forms.Application.DoEvents() 'フォームのコントロールが操作可能にする
         Loop
-        For Each html As HtmlElement In Me.WebBrowser1.Document.GetElementsByTagName("img")
+        For Each img As HtmlElement In Me.WebBrowser1.Document.GetElementsByTagName("img")
             Dim ss As String
 
             Dim ws1 As String
             Dim wc2 As System.Net.WebClient
             Dim localLOC As String
 
-            ss = html.GetAttribute("src")
+            ss = img.GetAttribute("src")
             wc2 = New System.Net.WebClient
             ws1 = ss
             ws1 = System.Text.RegularExpressions.Regex.Replace(ws1, "/", "\")
@@ -201,14 +201,14 @@ Public Class Form1
     End Sub
     Private Sub GetHtmlData2() '供覧用データ取り込み終了
 
-        For Each html As HtmlElement In Me.WebBrowser1.Document.GetElementsByTagName("img")
+        For Each img As HtmlElement In Me.WebBrowser1.Document.GetElementsByTagName("img")
             Dim ss As String
 
             Dim ws1 As String
             Dim wc2 As System.Net.WebClient
             Dim localLOC As String
 
-            ss = html.GetAttribute("src")
+            ss = img.GetAttribute("src")
             wc2 = New System.Net.WebClient
             ws1 = ss
             ws1 = System.Text.RegularExpressions.Regex.Replace(ws1, "/", "\")
@@ -250,14 +250,14 @@ Public Class Form1
             System.Windows.Forms.Application.DoEvents() 'フォームのコントロールが操作可能にする
         Loop
 
-        For Each html1 As HtmlElement In Me.WebBrowser1.Document.GetElementsByTagName("img")
+        For Each img As HtmlElement In Me.WebBrowser1.Document.GetElementsByTagName("img")
             Dim ss As String
 
             Dim ws1 As String
             Dim wc2 As System.Net.WebClient
             Dim localLOC As String
 
-            ss = html1.GetAttribute("src")
+            ss = img.GetAttribute("src")
             wc2 = New System.Net.WebClient
             ws1 = ss
             ws1 = System.Text.RegularExpressions.Regex.Replace(ws1, "/", "\")
@@ -292,7 +292,7 @@ Public Class Form1
     'フォルダ選択ボックス制御 
     '******************************
     Private Sub GetFolder()
-        Dim kiawy As String = Me.ToolStripTextBox2.Text
+        Dim folderFilter As String = Me.ToolStripTextBox2.Text
         ListBox1.Items.Clear()
         Dim di = New System.IO.DirectoryInfo(CDirectory & "\jdata")
         Dim alldi As System.IO.DirectoryInfo() = di.GetDirectories()
@@ -306,7 +306,7 @@ Public Class Form1
                 ' The folder filter is also a regular expression, and empty text matches every
                 ' folder. A pattern that is not yet complete matches none.
                 Try
-                    If (System.Text.RegularExpressions.Regex.IsMatch(cDIR.Name, kiawy)) Then
+                    If (System.Text.RegularExpressions.Regex.IsMatch(cDIR.Name, folderFilter)) Then
                         ListBox1.Items.Add(cDIR.Name)
                     End If
                 Catch ex As ArgumentException
