@@ -29,7 +29,6 @@ Module DataConvert
         Dim sr2 As System.IO.StreamReader
         Dim tempfile As String
         Dim tempfile2 As String
-        Dim tempfile3 As String
         Dim tempfile4 As String
         Dim linkline As String
         Dim sw1 As System.IO.StreamWriter
@@ -68,9 +67,7 @@ Module DataConvert
         sw1.WriteLine(linkline + "</head><body>")
         Dim Tx1 As String
         Dim Tx2 As String
-        Dim pp1 As Integer
         Dim scrL As Integer
-        Dim scrL2 As Integer
         Dim Wx As String
         Dim newtag As Byte
         Dim newtag2 As Byte
@@ -81,7 +78,6 @@ Module DataConvert
             Tx2 = ""
             Wx = ""
             scrL = 0
-            pp1 = 0
             newtag2 = 0
             A1 = ""
             newtag = 0
@@ -160,47 +156,28 @@ Module DataConvert
         'カラー化処理を行う（一括変換の場合）
         '（１）tempfile2のファイルをtempfile4に複写する 
         '（２）tempfile2のファイルを読み込み専用として開く
-        tempfile3 = tempfile2
         tempfile4 = FolderName + JName + ".html"
-        sr2 = New IO.StreamReader(tempfile3, System.Text.Encoding.GetEncoding("Shift-JIS"))
+        sr2 = New IO.StreamReader(tempfile2, System.Text.Encoding.GetEncoding("Shift-JIS"))
         sw2 = New IO.StreamWriter(tempfile4, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
         While sr2.EndOfStream = False
-            Dim Htmtag As Integer
             Dim brackets1 As Integer
-            Dim brackets2 As Integer
             Dim Clacket1 As Integer
-            Dim Clacket2 As Integer
-            Dim Sqacket1 As Integer
-            Dim Sqacket2 As Integer
             Dim UClacket1 As Integer
-            Dim UClacket2 As Integer
             Dim R1 As String
             Dim R2 As String
             Dim R3 As String
-            Dim R4 As String
-            Dim R5 As String
             Dim a2tag As String
             Dim a As Integer
-            Dim B As String
             Dim ick As Integer
             Dim g1 As Integer
             Dim g2 As Integer
-            Htmtag = 0
             brackets1 = 0
-            brackets2 = 0
             Clacket1 = 0
-            Clacket2 = 0
             UClacket1 = 0
-            UClacket2 = 0
-            Sqacket1 = 0
-            Sqacket2 = 0
             a2tag = ""
             R1 = ""
             R2 = ""
             R3 = ""
-            R4 = ""
-            R5 = ""
-            B = ""
             R2 = sr2.ReadLine()
             'カラー化データの作成
             'rubyのための処理
@@ -263,15 +240,13 @@ Module DataConvert
                 For ick = 1 To brackets1
                     R3 = R3 + "</span>"
                 Next
-            ElseIf brackets2 < 0 Then
             End If
             If UClacket1 > 0 Then
                 For ick = 1 To UClacket1
                     R3 = R3 + "</span>"
                 Next
-            ElseIf Clacket2 < 0 Then
             End If
-            R1 = R3 + R4 + R5
+            R1 = R3
             'spanタグをテキストから飛ばす処理を付け加える。
             If System.Text.RegularExpressions.Regex.IsMatch(R1, "arttitle", RegexOptions.IgnoreCase) = True Then
                 ' Lines holding the title class get no colouring: the four span openers added
@@ -292,7 +267,7 @@ Module DataConvert
         ' Removes both temporary files and temp_m.txt in CDirectory; File.Delete does not throw
         ' for a file that is already missing.
         File.Delete(tempfile)
-        File.Delete(tempfile3)
+        File.Delete(tempfile2)
         File.Delete(CDirectory + "\temp_m.txt")
         Form1.WebBrowser1.Navigate(tempfile4)
         NowAdd = tempfile4
@@ -309,7 +284,6 @@ Module DataConvert
         Dim sr2 As System.IO.StreamReader
         Dim tempfile As String
         Dim tempfile2 As String
-        Dim tempfile3 As String
         Dim tempfile4 As String
         Dim linkline As String
         Dim sw1 As System.IO.StreamWriter
@@ -341,9 +315,7 @@ Module DataConvert
 
         Dim Tx1 As String
         Dim Tx2 As String
-        Dim pp1 As Integer
         Dim scrL As Integer
-        Dim scrL2 As Integer
         Dim Wx As String
         Dim newtag As Byte
         Dim newtag2 As Byte
@@ -354,7 +326,6 @@ Module DataConvert
             Tx2 = ""
             Wx = ""
             scrL = 0
-            pp1 = 0
             newtag2 = 0
             A1 = ""
             newtag = 0
@@ -424,47 +395,28 @@ Module DataConvert
         sw1.Close()
         'カラー化処理を行う（一括変換の場合）
         '（１）tempfile2のファイルをtempfile4に複写する 
-        tempfile3 = tempfile2
         tempfile4 = FolderName + JName + ".html"
-        sr2 = New IO.StreamReader(tempfile3, System.Text.Encoding.GetEncoding("Shift-JIS"))
+        sr2 = New IO.StreamReader(tempfile2, System.Text.Encoding.GetEncoding("Shift-JIS"))
         sw2 = New IO.StreamWriter(tempfile4, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
         While sr2.EndOfStream = False
-            Dim Htmtag As Integer
             Dim brackets1 As Integer
-            Dim brackets2 As Integer
             Dim Clacket1 As Integer
-            Dim Clacket2 As Integer
-            Dim Sqacket1 As Integer
-            Dim Sqacket2 As Integer
             Dim UClacket1 As Integer
-            Dim UClacket2 As Integer
             Dim R1 As String
             Dim R2 As String
             Dim R3 As String
-            Dim R4 As String
-            Dim R5 As String
             Dim a2tag As String
             Dim a As Integer
-            Dim B As String
             Dim ick As Integer
             Dim g1 As Integer
             Dim g2 As Integer
-            Htmtag = 0
             brackets1 = 0
-            brackets2 = 0
             Clacket1 = 0
-            Clacket2 = 0
             UClacket1 = 0
-            UClacket2 = 0
-            Sqacket1 = 0
-            Sqacket2 = 0
             a2tag = ""
             R1 = ""
             R2 = ""
             R3 = ""
-            R4 = ""
-            R5 = ""
-            B = ""
             R2 = sr2.ReadLine()
             'カラー化データの作成
             'rubyのために
@@ -523,15 +475,13 @@ Module DataConvert
                 For ick = 1 To brackets1
                     R3 = R3 + "</span>"
                 Next
-            ElseIf brackets2 < 0 Then
             End If
             If UClacket1 > 0 Then
                 For ick = 1 To UClacket1
                     R3 = R3 + "</span>"
                 Next
-            ElseIf Clacket2 < 0 Then
             End If
-            R1 = R3 + R4 + R5
+            R1 = R3
             'spanタグをテキストから飛ばす処理を付け加える。
             If System.Text.RegularExpressions.Regex.IsMatch(R1, "arttitle", RegexOptions.IgnoreCase) = True Then
                 R1 = Replace(R1, "<span class=""t1"">", "")
@@ -548,7 +498,7 @@ Module DataConvert
         sr2.Close()
         sw2.Close()
         File.Delete(tempfile)
-        File.Delete(tempfile3)
+        File.Delete(tempfile2)
         File.Delete(CDirectory + "\temp_m.txt")
         Form1.WebBrowser1.Navigate(tempfile4)
         NowAdd = tempfile4
@@ -565,7 +515,6 @@ Module DataConvert
         Dim sr2 As System.IO.StreamReader
         Dim tempfile As String
         Dim tempfile2 As String
-        Dim tempfile3 As String
         Dim tempfile4 As String
         Dim linkline As String
         Dim sw1 As System.IO.StreamWriter
@@ -618,47 +567,28 @@ Module DataConvert
         sr.Close()
         sw1.Close()
         'カラー化処理を行う
-        tempfile3 = tempfile2
         tempfile4 = FolderName + JName + ".html"
-        sr2 = New IO.StreamReader(tempfile3, System.Text.Encoding.GetEncoding("Shift-JIS"))
+        sr2 = New IO.StreamReader(tempfile2, System.Text.Encoding.GetEncoding("Shift-JIS"))
         sw2 = New IO.StreamWriter(tempfile4, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
         While sr2.EndOfStream = False
-            Dim Htmtag As Integer
             Dim brackets1 As Integer
-            Dim brackets2 As Integer
             Dim Clacket1 As Integer
-            Dim Clacket2 As Integer
-            Dim Sqacket1 As Integer
-            Dim Sqacket2 As Integer
             Dim UClacket1 As Integer
-            Dim UClacket2 As Integer
             Dim R1 As String
             Dim R2 As String
             Dim R3 As String
-            Dim R4 As String
-            Dim R5 As String
             Dim a2tag As String
             Dim a As Integer
-            Dim B As String
             Dim ick As Integer
             Dim g1 As Integer
             Dim g2 As Integer
-            Htmtag = 0
             brackets1 = 0
-            brackets2 = 0
             Clacket1 = 0
-            Clacket2 = 0
             UClacket1 = 0
-            UClacket2 = 0
-            Sqacket1 = 0
-            Sqacket2 = 0
             a2tag = ""
             R1 = ""
             R2 = ""
             R3 = ""
-            R4 = ""
-            R5 = ""
-            B = ""
             R2 = sr2.ReadLine()
             'カラー化データの作成
             R2 = System.Text.RegularExpressions.Regex.Replace(R2, "= ", "=")
@@ -712,15 +642,13 @@ Module DataConvert
                 For ick = 1 To brackets1
                     R3 = R3 + "</span>"
                 Next
-            ElseIf brackets2 < 0 Then
             End If
             If UClacket1 > 0 Then
                 For ick = 1 To UClacket1
                     R3 = R3 + "</span>"
                 Next
-            ElseIf Clacket2 < 0 Then
             End If
-            R1 = R3 + R4 + R5
+            R1 = R3
             'spanタグをテキストから飛ばす処理を付け加える。
             If System.Text.RegularExpressions.Regex.IsMatch(R1, "arttitle", RegexOptions.IgnoreCase) = True Then
                 R1 = Replace(R1, "<span class=""t1"">", "")
@@ -735,7 +663,7 @@ Module DataConvert
         sr2.Close()
         sw2.Close()
         File.Delete(tempfile)
-        File.Delete(tempfile3)
+        File.Delete(tempfile2)
         Form1.WebBrowser1.Navigate(tempfile4)
     End Sub
 
@@ -746,21 +674,13 @@ Module DataConvert
     ''' </summary>
     Private Sub XML1_1()
         Dim tempfile3 As String
-        Dim tempfile_W1 As String
-        Dim tempfile_W2 As String
         Dim sr1 As System.IO.StreamReader
-        Dim sr6 As System.IO.StreamReader
         Dim tempfile4 As String
-        Dim tempfile5 As String
         Dim sw4 As IO.StreamWriter
         Dim sw5 As IO.StreamWriter
         Dim R1 As String
-        Dim R2 As String
-        Dim R3 As String
 
-        Dim x1 As String
         Dim LogF1 As String
-        Dim sw10 As System.IO.StreamWriter
         Dim Wc As Integer
         Dim v1 As Byte
 
@@ -775,8 +695,6 @@ Module DataConvert
         Wc = 0
 
         R1 = Nothing
-        R2 = Nothing
-        R3 = Nothing
         v1 = 0
         'カラー化完了済みのファイル（tempfile4ファイルから始め各タグを処理する）
         While sr1.EndOfStream = False
@@ -868,26 +786,14 @@ Module DataConvert
     ''' &lt;FolderName&gt;&lt;JName&gt;.xm, then copies it to a .xml file beside it.
     ''' </summary>
     Private Sub XML1_2()
-        Dim t1 As Byte
-        Dim t2 As Byte
-        Dim t3 As Byte
-        Dim Wc As Integer
-        Dim Wx As String
         Dim tempfile5 As String
         Dim tempfile4 As String
         Dim sr6 As System.IO.StreamReader
         Dim sw5 As IO.StreamWriter
         Dim R1 As String
-        Dim R2 As String
-        Dim R3 As String
-        Dim R4 As String
-        Dim R5 As String
-        Dim Wj1 As String
-        Dim Wj2 As String
         Dim Wj3 As Integer
         Dim Flg1 As Byte
         Dim Flg2 As Byte
-        Dim Flg3 As Byte
         Dim WkWv As Integer
         Dim sr7 As System.IO.StreamReader
         Dim sw7 As System.IO.StreamWriter
@@ -902,18 +808,11 @@ Module DataConvert
         sw5 = New IO.StreamWriter(tempfile5, False, System.Text.Encoding.GetEncoding("Shift-JIS"))
 
         R1 = Nothing
-        R2 = Nothing
-        R3 = Nothing
-        Wj1 = ""
-        Wj2 = ""
         ' Wj3 counts the lines written to the .xm file, the three header lines first, so WkWv is
         ' the number of the last line that still holds </div>, which the copy below leaves out.
         Wj3 = 3
         Flg1 = 0
         Flg2 = 0
-        t1 = 0
-        t2 = 0
-        t3 = 0
         WkWv = 0
 
         sw5.WriteLine("<?xml version=""1.0"" encoding=""Shift_JIS"" ?>")
@@ -923,8 +822,6 @@ Module DataConvert
 
         While sr6.EndOfStream = False
             R1 = sr6.ReadLine()
-            t1 = 0
-            t2 = 0
             If System.Text.RegularExpressions.Regex.IsMatch(R1, "=""arttitle""", RegexOptions.IgnoreCase) = True Then
                 Flg1 = 1
             End If
@@ -966,7 +863,6 @@ Module DataConvert
                 WkWv = Wj3
             End If
 
-            Wj1 = ""
         End While
 
 
